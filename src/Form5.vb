@@ -52,10 +52,13 @@ Public Class Form5
     Sub files()
         If registerme = "False" Then
             Try
-                ' Without the overwrite flag, CopyDirectory throws if target files already exist.
-                ' Any failure is reported as "already copied" and the patch step still runs.
+                ' Without the overwrite flag, CopyDirectory copies what is missing, then throws for the
+                ' files that already exist. Only when every failed file is already in store is that
+                ' reported as "already copied" and the patch step still runs; any other failure stops
+                ' the install.
                 My.Computer.FileSystem.CopyDirectory(location2, store)
-            Catch ex As Exception
+            Catch ex As IOException When ex.Data.Count > 0 AndAlso
+                ex.Data.Keys.Cast(Of String).All(Function(failed) File.Exists(store & failed.Substring(Path.GetFullPath(location2).TrimEnd(Path.DirectorySeparatorChar).Length)))
                 MessageBox.Show("The files seem to already be copied, I'll skip this part.")
             End Try
         End If
@@ -92,10 +95,10 @@ Public Class Form5
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Paths", "Goodies", store & "\Goodies")
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Paths", "SaveGame", store & "\Cities")
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Paths", "Scenarios", store & "\Scenario")
-        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Version", "SimCity 2000", "00000100", RegistryValueKind.DWord)
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Version", "SimCity 2000", &H100, RegistryValueKind.DWord)
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Windows", "Display", "8 1")
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Windows", "Color Check", "00000000", RegistryValueKind.DWord)
-        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Windows", "Last Color Depth", "00000020", RegistryValueKind.DWord)
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Windows", "Last Color Depth", &H20, RegistryValueKind.DWord)
         If menu1 = "True" Then
             ' The folder must exist before the shortcut is saved. CreateDirectory does nothing if
             ' it is already there.

@@ -21,7 +21,7 @@ static int find_alias(const char *alias)
     return -1;
 }
 
-long mciSendStringA(const char *command, char *returnString, long returnLength, long callback)
+unsigned int mciSendStringA(const char *command, char *returnString, unsigned int returnLength, void *callback)
 {
     char verb[16] = "", alias[64] = "", file[1024] = "";
     const char *at;

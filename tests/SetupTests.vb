@@ -172,6 +172,18 @@ Public Class SetupTests
         Assert.IsType(Of FileNotFoundException)(stopped)
         Assert.False(Directory.Exists(game))
         Assert.Empty(messages)
+
+        ' The folder to install from is missing: the install stops, and does not call the files copied.
+        forms.Form5.Close()
+        My.Computer.Registry.CurrentUser.DeleteSubKeyTree("Software\Maxis", False)
+        WriteChoices(Choices("False"))
+        File.WriteAllText("location", Path.Combine(work, "no-disk"))
+        AddHandler Application.ThreadException, handler
+        forms.Form5.Show()
+        RemoveHandler Application.ThreadException, handler
+        Assert.IsType(Of DirectoryNotFoundException)(stopped)
+        Assert.Empty(messages)
+        Assert.Null(My.Computer.Registry.GetValue(Key & "Paths", "Home", Nothing))
     End Sub
 
     <Fact>
