@@ -6,7 +6,7 @@ Imports Microsoft.Win32
 ''' left as text files in the working directory.
 ''' </summary>
 Public Class Form5
-    Dim location2, store, mayor, company, desktop, menu1, shortcut1, registerme, patch, scurk, language As String
+    Dim source, store, mayor, company, desktop, startMenu, shortcut, registerOnly, patch, scurk, language As String
 
     ''' <summary>
     ''' Closing this form also closes BACKGROUND, so the setup ends with it.
@@ -20,21 +20,21 @@ Public Class Form5
         Label1.Text = "Grabbing Information"
         ' ReadAllText throws if any settings file is missing, which stops the install before
         ' anything is copied. All files are read here, before Cleanup deletes them.
-        shortcut1 = My.Computer.FileSystem.ReadAllText("shortcut")
+        shortcut = My.Computer.FileSystem.ReadAllText("shortcut")
         desktop = My.Computer.FileSystem.ReadAllText("desktop")
-        menu1 = My.Computer.FileSystem.ReadAllText("menu")
-        location2 = My.Computer.FileSystem.ReadAllText("location")
+        startMenu = My.Computer.FileSystem.ReadAllText("menu")
+        source = My.Computer.FileSystem.ReadAllText("location")
         store = My.Computer.FileSystem.ReadAllText("store")
         mayor = My.Computer.FileSystem.ReadAllText("user")
         company = My.Computer.FileSystem.ReadAllText("company")
-        registerme = My.Computer.FileSystem.ReadAllText("register")
+        registerOnly = My.Computer.FileSystem.ReadAllText("register")
         patch = My.Computer.FileSystem.ReadAllText("patch")
         scurk = My.Computer.FileSystem.ReadAllText("SCURK")
         language = My.Computer.FileSystem.ReadAllText("language")
         Label1.Text = "Copying Files"
         ' Flags are compared as exact, case-sensitive "True"/"False" text. Any other content
         ' counts as not set, and here that skips copying and patching.
-        If registerme = "False" Then
+        If registerOnly = "False" Then
             files()
         End If
 
@@ -50,15 +50,15 @@ Public Class Form5
         MessageBox.Show("Enjoy SC2k!")
     End Sub
     Sub files()
-        If registerme = "False" Then
+        If registerOnly = "False" Then
             Try
                 ' Without the overwrite flag, CopyDirectory copies what is missing, then throws for the
                 ' files that already exist. Only when every failed file is already in store is that
                 ' reported as "already copied" and the patch step still runs; any other failure stops
                 ' the install.
-                My.Computer.FileSystem.CopyDirectory(location2, store)
+                My.Computer.FileSystem.CopyDirectory(source, store)
             Catch ex As IOException When ex.Data.Count > 0 AndAlso
-                ex.Data.Keys.Cast(Of String).All(Function(failed) File.Exists(store & failed.Substring(Path.GetFullPath(location2).TrimEnd(Path.DirectorySeparatorChar).Length)))
+                ex.Data.Keys.Cast(Of String).All(Function(failed) File.Exists(store & failed.Substring(Path.GetFullPath(source).TrimEnd(Path.DirectorySeparatorChar).Length)))
                 MessageBox.Show("The files seem to already be copied, I'll skip this part.")
             End Try
         End If
@@ -99,13 +99,13 @@ Public Class Form5
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Windows", "Display", "8 1")
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Windows", "Color Check", "00000000", RegistryValueKind.DWord)
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\Windows", "Last Color Depth", &H20, RegistryValueKind.DWord)
-        If menu1 = "True" Then
+        If startMenu = "True" Then
             ' The folder must exist before the shortcut is saved. CreateDirectory does nothing if
             ' it is already there.
             My.Computer.FileSystem.CreateDirectory(My.Computer.FileSystem.SpecialDirectories.Programs & "\Maxis\SimCity 2000")
             CreateShortCut(store & "\SIMCITY.EXE", My.Computer.FileSystem.SpecialDirectories.Programs & "\Maxis\SimCity 2000\", "SimCity 2000", store, 1, 0)
         End If
-        If shortcut1 = "True" Then
+        If shortcut = "True" Then
             CreateShortCut(store & "\SIMCITY.EXE", My.Computer.FileSystem.SpecialDirectories.Desktop, "SimCity 2000", store, 1, 0)
         End If
         ' These values are written only when that option was chosen. Its menu shortcut also needs
@@ -122,7 +122,7 @@ Public Class Form5
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\SCURK", "SnapToGrid", 0, RegistryValueKind.DWord)
 
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Maxis\SimCity 2000\SCURK", "Sound", 1, RegistryValueKind.DWord)
-            If menu1 = "True" Then
+            If startMenu = "True" Then
                 CreateShortCut(store & "\WINSCURK.EXE", My.Computer.FileSystem.SpecialDirectories.Programs & "\Maxis\SimCity 2000\", "SimCity Urban Renewal Kit", store, 1, 0)
             End If
         End If
