@@ -174,13 +174,13 @@ Module module1
 
                         Using binaryReader As New BinaryReader(input)
 
-                            Dim imageBytes() As Byte = binaryReader.ReadBytes(CInt(input.Length))
+                            Dim resourceBytes() As Byte = binaryReader.ReadBytes(CInt(input.Length))
 
                             Using fileStream As New FileStream(fileName, FileMode.Create)
 
                                 Using binaryWriter As New BinaryWriter(fileStream)
 
-                                    binaryWriter.Write(imageBytes)
+                                    binaryWriter.Write(resourceBytes)
                                 End Using
                             End Using
                         End Using
