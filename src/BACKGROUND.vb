@@ -1,5 +1,5 @@
 Public Class BACKGROUND
-    Private Declare Function SetWindowPos Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal hWndIntertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Boolean
+    Private Declare Function SetWindowPos Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Boolean
     Private Declare Function GetSystemMetrics Lib "user32.dll" (ByVal Which As Integer) As Integer
 
     '// here are some constants we will need in order to have the code do what we want
@@ -44,7 +44,6 @@ Public Class BACKGROUND
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        Dim startinfo As String = "https://brilelix.net"
-        System.Diagnostics.Process.Start(startinfo)
+        System.Diagnostics.Process.Start("https://brilelix.net")
     End Sub
 End Class
